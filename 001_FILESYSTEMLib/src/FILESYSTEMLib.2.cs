@@ -150,6 +150,8 @@ namespace FILESYSTEMLib
     [ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("59D3CA21-1C5E-11D0-9EDD-444553540000"), ClassInterface(ClassInterfaceType.None)]
     public class KESIFILEClass : IKESIFile, KESIFILE
     {
+        [DispId(1)]
+        public virtual extern object RootSection { [return: MarshalAs(UnmanagedType.IDispatch)] [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; }
         /// <summary>
         /// Each extern member has no managed body. The runtime forwards the call to the COM object,
         /// so the signature and DispId here must match the component exactly.

@@ -512,6 +512,13 @@ namespace FILESYSTEMLib {
     [ComImportAttribute()]
     [TypeLibTypeAttribute(TypeLibTypeFlags.FDispatchable)]
     public interface IKESIFile {
+        [DispIdAttribute(1)]
+        object RootSection {
+            [return: MarshalAs(UnmanagedType.IDispatch)]
+            [MethodImplAttribute(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+            get;
+        }
+        
         [DispIdAttribute(11)]
         [MethodImplAttribute(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void SaveFile();

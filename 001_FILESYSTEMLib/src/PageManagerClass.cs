@@ -89,5 +89,6 @@ namespace FILESYSTEMLib
         /// </summary>
         [DispId(-552), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         public virtual extern void AboutBox();
+        public virtual extern event _DPageManagerEvents_RequestPasswordEventHandler RequestPassword;
     }
 }

@@ -536,7 +536,7 @@ Partial Friend Class DalnelioPrint
         Else
             tag = ";" & tag
             'Get the position of the substring to be extracted
-            posStart = InStr(tag, ";" & PropName & "=", 1)
+            posStart = InStr(tag, ";" & PropName & "=", CompareMethod.Text)
             If (posStart < 1) Then Exit Function
             posStart = posStart + Len(PropName) + 2
             posEnd = InStr(posStart, tag, ";", 1)

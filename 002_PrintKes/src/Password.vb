@@ -1,0 +1,3 @@
+Public Class Password
+
+End Class
