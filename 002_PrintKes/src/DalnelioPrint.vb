@@ -76,6 +76,8 @@ Partial Friend Class DalnelioPrint
 
         If PrintDlg.ShowDialog() = DialogResult.OK Then
             PrintDoc.PrinterSettings = PrintDlg.PrinterSettings
+            'Mono's preview leaves its own print controller on the document
+            PrintDoc.PrintController = New System.Drawing.Printing.StandardPrintController
             Try
                 PrintDoc.Print()
             Finally
@@ -146,9 +148,9 @@ Partial Friend Class DalnelioPrint
 
         ocrIStreamStr.Close()
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream)
         ocrIStream = Nothing
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStreamStr.iStream)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStreamStr.iStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStreamStr.iStream)
         ocrIStreamStr.iStream = Nothing
         ocrIStreamStr = Nothing
 
@@ -181,9 +183,9 @@ Partial Friend Class DalnelioPrint
 
                 ocrIStreamStr2.Close()
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream2)
+                If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStream2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream2)
                 ocrIStream2 = Nothing
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStreamStr2.iStream)
+                If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStreamStr2.iStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStreamStr2.iStream)
                 ocrIStreamStr2.iStream = Nothing
                 ocrIStreamStr2 = Nothing
 
@@ -636,6 +638,7 @@ ErrHandler:
 
             PrintDoc.PrinterSettings.FromPage = System.Convert.ToInt32(TextBoxPageNum.Text)
             PrintDoc.PrinterSettings.ToPage = System.Convert.ToInt32(TextBoxPageNum.Text)
+            PrintDoc.PrintController = New System.Drawing.Printing.StandardPrintController
 
             PrintPreviewControl1.Document = Nothing
             PrintPreviewControl1.Document = PrintDoc
@@ -687,7 +690,7 @@ ErrHandler:
         Loop
     End Sub
 
-    Private Sub DalnelioPrint_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub DalnelioPrint_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave, MyBase.FormClosed
 
         OrgDALNELIOFile.Close()
         OrgDALNELIOFile = Nothing

@@ -1,4 +1,6 @@
-'A read-only, seekable Stream over the OLE IStream in iStream; closing it leaves iStream set.
+'A read-only Stream over the OLE IStream in iStream, read from where iStream stands; closing it
+'leaves iStream set. It does not seek: Mono's Image.FromStream rewinds a seekable stream to its
+'start, where the colour picture's header lies, but reads a forward-only one from where it is.
 Public Class IStreamStream
     Inherits System.IO.Stream
 
@@ -12,7 +14,7 @@ Public Class IStreamStream
 
     Public Overrides ReadOnly Property CanSeek() As Boolean
         Get
-            Return True
+            Return False
         End Get
     End Property
 
@@ -24,18 +26,16 @@ Public Class IStreamStream
 
     Public Overrides ReadOnly Property Length() As Long
         Get
-            Dim stat(0) As Microsoft.VisualStudio.OLE.Interop.STATSTG
-            iStream.Stat(stat, 1)
-            Return stat(0).cbSize.QuadPart
+            Throw New NotSupportedException()
         End Get
     End Property
 
     Public Overrides Property Position() As Long
         Get
-            Return Seek(0, System.IO.SeekOrigin.Current)
+            Throw New NotSupportedException()
         End Get
         Set(ByVal value As Long)
-            Seek(value, System.IO.SeekOrigin.Begin)
+            Throw New NotSupportedException()
         End Set
     End Property
 
@@ -48,11 +48,7 @@ Public Class IStreamStream
     End Function
 
     Public Overrides Function Seek(ByVal offset As Long, ByVal origin As System.IO.SeekOrigin) As Long
-        Dim move As Microsoft.VisualStudio.OLE.Interop.LARGE_INTEGER
-        Dim newPosition(0) As Microsoft.VisualStudio.OLE.Interop.ULARGE_INTEGER
-        move.QuadPart = offset
-        iStream.Seek(move, origin, newPosition)
-        Return newPosition(0).QuadPart
+        Throw New NotSupportedException()
     End Function
 
     Public Overrides Sub Flush()

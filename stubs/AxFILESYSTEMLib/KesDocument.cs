@@ -14,7 +14,7 @@ namespace AxFILESYSTEMLib
     using System.Linq;
     using System.Text;
     using FILESYSTEMLib;
-    using Mono.Unix;
+    using Mono.Unix.Native;
     using OLE = Microsoft.VisualStudio.OLE.Interop;
 
     public class KesDocument : KESIFILE
@@ -57,14 +57,15 @@ namespace AxFILESYSTEMLib
         /// </summary>
         internal static KesDocument Open(string fileName)
         {
-            if (!File.Exists(fileName) || IsReadOnly(fileName))
-            {
-                return null;
-            }
             FileStream file = null;
             try
             {
                 file = new FileStream(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.Read);
+                if (IsReadOnly(file))
+                {
+                    file.Dispose();
+                    return null;
+                }
                 return new KesDocument(file);
             }
             catch (Exception e) when (e is IOException || e is InvalidDataException || e is UnauthorizedAccessException)
@@ -74,12 +75,12 @@ namespace AxFILESYSTEMLib
             }
         }
 
-        // Mono maps the ReadOnly attribute to the owner's write permission, but reports it from
-        // access(2), which always allows root: read the permission itself as well.
-        private static bool IsReadOnly(string fileName)
+        // Mono maps the ReadOnly attribute to the owner's write permission, but root may open such
+        // a file for writing all the same: read the permission itself.
+        private static bool IsReadOnly(FileStream file)
         {
-            return File.GetAttributes(fileName).HasFlag(FileAttributes.ReadOnly)
-                || !new UnixFileInfo(fileName).FileAccessPermissions.HasFlag(FileAccessPermissions.UserWrite);
+            Syscall.fstat((int)file.SafeFileHandle.DangerousGetHandle(), out Stat stat);
+            return (stat.st_mode & FilePermissions.S_IWUSR) == 0;
         }
 
         private string Text(string name)
@@ -262,18 +263,10 @@ namespace AxFILESYSTEMLib
 
         public void Seek(OLE.LARGE_INTEGER dlibMove, uint dwOrigin, OLE.ULARGE_INTEGER[] plibNewPosition)
         {
-            long position = this.data.Seek(dlibMove.QuadPart, (SeekOrigin)dwOrigin);
-            if (plibNewPosition != null && plibNewPosition.Length > 0)
-            {
-                plibNewPosition[0].QuadPart = (ulong)position;
-            }
+            this.data.Seek(dlibMove.QuadPart, (SeekOrigin)dwOrigin);
         }
 
-        public void Stat(OLE.STATSTG[] pstatstg, uint grfStatFlag)
-        {
-            pstatstg[0].cbSize.QuadPart = (ulong)this.data.Length;
-        }
-
+        public void Stat(OLE.STATSTG[] pstatstg, uint grfStatFlag) => throw new NotSupportedException();
         public void Write(byte[] pv, uint cb, out uint pcbWritten) => throw new NotSupportedException();
         public void SetSize(OLE.ULARGE_INTEGER libNewSize) => throw new NotSupportedException();
         public void CopyTo(OLE.IStream pstm, OLE.ULARGE_INTEGER cb, OLE.ULARGE_INTEGER[] pcbRead, OLE.ULARGE_INTEGER[] pcbWritten) => throw new NotSupportedException();
