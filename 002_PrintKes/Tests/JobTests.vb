@@ -196,14 +196,15 @@ Public Class JobTests
     <Fact>
     Public Sub PrintsTheChosenPagesToThePrinter()
         Dim printed = Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"))
-        Dim before = printed.GetFiles("*.pdf").Length
+        Dim before = printed.GetFiles("*.pdf").Select(Function(p) p.Name).ToList()
         Assert.Equal("printed", Run(NameOf(PrintProbe), Notes))
         Dim pdf As FileInfo = Nothing
         For wait = 1 To 120
-            pdf = printed.GetFiles("*.pdf").OrderBy(Function(p) p.LastWriteTime).LastOrDefault()
-            If printed.GetFiles("*.pdf").Length > before AndAlso pdf.LastWriteTime < Date.Now.AddSeconds(-1) Then Exit For
+            pdf = printed.GetFiles("*.pdf").FirstOrDefault(Function(p) Not before.Contains(p.Name) AndAlso p.LastWriteTime < Date.Now.AddSeconds(-1))
+            If pdf IsNot Nothing Then Exit For
             Threading.Thread.Sleep(500)
         Next
+        Assert.NotNull(pdf)
         Assert.Matches("Pages:\s+2\n", Tool("pdfinfo", pdf.FullName))
         Assert.Matches("(?s)Second page note.*Third page note", Tool("pdftotext", pdf.FullName & " -"))
     End Sub
