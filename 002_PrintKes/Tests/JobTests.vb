@@ -3,12 +3,22 @@ Public Class JobTests
 
     Private Shared ReadOnly Pages As String = Document("pages.kes", "Tag", "", "1/Picture", Picture(Color.Blue), "2/Picture", Picture(Color.Lime), "3/Picture", Picture(Color.Red))
 
+    Private Shared ReadOnly ReadOnlyPages As String = ReadOnlyCopy(Pages)
+
     Private Shared ReadOnly Notes As String = Document("notes.kes", "Tag", "",
         "1/Picture", Picture(Color.Black),
         "1/Highlights", Highlight(100, 100, -1, 300, 200, "", "Sticky") & Highlight(100, 500, 1, 400, 100, "", "Text note") & Highlight(500, 100, -1, 200, 200, "Invis=True", "Hidden"),
         "2/Picture", Picture(Color.White), "2/ColorInfo", New Byte(11) {}.Concat(Picture(Color.Red, format:=Imaging.ImageFormat.Jpeg)).ToArray(),
         "2/Highlights", Highlight(100, 100, -1, 400, 200, "", "Second page note"),
         "3/Picture", Picture(Color.White), "3/Highlights", Highlight(100, 100, 1, 400, 100, "", "Third page note"), "4/OCR", "text")
+
+    Private Shared Function ReadOnlyCopy(ByVal name As String) As String
+        Dim copy = Path.Combine(Folder, "readonly.kes")
+        If File.Exists(copy) Then File.SetAttributes(copy, FileAttributes.Normal)
+        File.Copy(Path.Combine(Folder, name), copy, True)
+        File.SetAttributes(copy, FileAttributes.ReadOnly)
+        Return "readonly.kes"
+    End Function
 
     Private Shared Function Area(ByVal page As Bitmap, ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Rectangle
         Return New Rectangle(left * page.Width \ 850, top * page.Height \ 1100, width * page.Width \ 850, height * page.Height \ 1100)
@@ -50,9 +60,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub ReadOnlyDocumentOpensThroughTemporaryCopy()
-        File.Copy(Path.Combine(Folder, Pages), Path.Combine(Folder, "readonly.kes"), True)
-        File.SetAttributes(Path.Combine(Folder, "readonly.kes"), FileAttributes.ReadOnly)
-        Assert.Equal("Print-KES (v5.0) - [readonly.kes] / 3 True", Run(NameOf(CopyProbe), "readonly.kes"))
+        Assert.Equal("Print-KES (v5.0) - [readonly.kes] / 3 True", Run(NameOf(CopyProbe), ReadOnlyPages))
     End Sub
 
     Friend Shared Iterator Function CopyProbe(ByVal f As DalnelioPrint) As IEnumerable
@@ -245,9 +253,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub LeavingClosesTheDocumentAndDeletesTheCopy()
-        File.Copy(Path.Combine(Folder, Pages), Path.Combine(Folder, "leave.kes"), True)
-        File.SetAttributes(Path.Combine(Folder, "leave.kes"), FileAttributes.ReadOnly)
-        Assert.Equal("True False", Run(NameOf(LeaveProbe), "leave.kes"))
+        Assert.Equal("True False", Run(NameOf(LeaveProbe), ReadOnlyPages))
     End Sub
 
     Friend Shared Iterator Function LeaveProbe(ByVal f As DalnelioPrint) As IEnumerable
