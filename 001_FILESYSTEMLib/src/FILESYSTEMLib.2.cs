@@ -151,7 +151,12 @@ namespace FILESYSTEMLib
     public class KESIFILEClass : IKESIFile, KESIFILE
     {
         [DispId(1)]
-        public virtual extern object RootSection { [return: MarshalAs(UnmanagedType.IDispatch)] [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; }
+        public virtual extern object RootSection
+        {
+            [return: MarshalAs(UnmanagedType.IDispatch)]
+            [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+            get;
+        }
         /// <summary>
         /// Each extern member has no managed body. The runtime forwards the call to the COM object,
         /// so the signature and DispId here must match the component exactly.
