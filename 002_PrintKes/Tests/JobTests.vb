@@ -145,8 +145,8 @@ Public Class JobTests
     Friend Shared Iterator Function RenderProbe(ByVal f As DalnelioPrint) As IEnumerable
         Yield Loaded(f)
         Dim page = Render(f, 1)
-        Dim sticky = Area(page, 100, 100, 300, 200)
-        Console.Write(String.Join(" ", "picture", Count(page, Area(page, 600, 600, 100, 100), Color.Black) = Area(page, 600, 600, 100, 100).Width * Area(page, 600, 600, 100, 100).Height,
+        Dim sticky = Area(page, 100, 100, 300, 200), picture = Area(page, 600, 600, 100, 100)
+        Console.Write(String.Join(" ", "picture", Count(page, picture, Color.Black) = picture.Width * picture.Height,
             "sticky", Count(page, sticky, Color.Yellow) > sticky.Width * sticky.Height \ 2, Count(page, sticky, Color.Black) > 20,
             "text", Count(page, Area(page, 100, 500, 400, 100), Color.Blue) > 20,
             "hidden", Count(page, Area(page, 500, 100, 200, 200), Color.Yellow) > 0))

@@ -30,16 +30,17 @@ namespace AxFILESYSTEMLib
             {
                 foreach (ZipArchiveEntry entry in archive.Entries)
                 {
+                    using (var stream = entry.Open())
                     using (var data = new MemoryStream())
                     {
-                        entry.Open().CopyTo(data);
+                        stream.CopyTo(data);
                         this.entries[entry.FullName] = data.ToArray();
                     }
                 }
             }
             this.Tag = this.Text("Tag") ?? string.Empty;
             this.Password = this.Text("Password");
-            var pages = this.entries.Keys.Select(name => name.Split('/')).Where(parts => parts.Length == 2 && parts[0].All(char.IsDigit) && parts[0].Length > 0)
+            var pages = this.entries.Keys.Select(name => name.Split('/')).Where(parts => parts.Length == 2 && parts[0].Length > 0 && parts[0].All(char.IsDigit))
                 .Select(parts => int.Parse(parts[0], CultureInfo.InvariantCulture)).Distinct().OrderBy(n => n)
                 .Select(n => new KesPage(name => this.entries.TryGetValue(n + "/" + name, out byte[] data) ? data : null));
             this.rootSection = new KesSection(new KesCollection(pages));
