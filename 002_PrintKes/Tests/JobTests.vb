@@ -215,6 +215,10 @@ Public Class JobTests
         Assert.NotNull(pdf)
         Assert.Matches("Pages:\s+2\n", Tool("pdfinfo", pdf.FullName))
         Assert.Matches("(?s)Second page note.*Third page note", Tool("pdftotext", pdf.FullName & " -"))
+        'The third page's note lies where its highlight puts it on the paper: 100 of the picture's 850 by 1100 from the corner
+        Dim note = Text.RegularExpressions.Regex.Match(Tool("pdftotext", "-bbox """ & pdf.FullName & """ -"), "(?s)<page width=""([\d.]+)"" height=""([\d.]+)"">(?:(?!</page>).)*?<word xMin=""([\d.]+)"" yMin=""([\d.]+)""[^>]*>Third<")
+        Assert.InRange(Double.Parse(note.Groups(3).Value) - 100 * Double.Parse(note.Groups(1).Value) / 850, -3, 3)
+        Assert.InRange(Double.Parse(note.Groups(4).Value) - 100 * Double.Parse(note.Groups(2).Value) / 1100, -3, 3)
     End Sub
 
     Private Shared Function Tool(ByVal name As String, ByVal arguments As String) As String

@@ -126,6 +126,11 @@ Partial Friend Class DalnelioPrint
 
         e.HasMorePages = False
         If (e.Cancel) Then Exit Sub
+        If Not PrintDoc.PrintController.IsPreview Then
+            'Mono's printer places pictures and text in points: count in points, 1/100 inch each
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.Transform = New Drawing2D.Matrix(0.72, 0, 0, 0.72, 0, 0)
+        End If
         Dim Page
         Page = Pages.Item(iPageNum)
 
