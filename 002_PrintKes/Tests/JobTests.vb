@@ -49,7 +49,16 @@ Public Class JobTests
     <Fact>
     Public Sub SecureDocumentIsRefused()
         File.WriteAllText(Path.Combine(Folder, "secure.sek"), "encrypted")
-        Assert.Equal("Print KES: Unable to open the sek file.", Run(NameOf(RefusalProbe), "secure.sek"))
+        'The program's temporary files go to a folder of this test's own: no temporary file for the decrypted document stays there
+        Dim temp = Directory.CreateDirectory(Path.Combine(Folder, Guid.NewGuid().ToString()))
+        Environment.SetEnvironmentVariable("TMPDIR", temp.FullName)
+        Try
+            Assert.Equal("Print KES: Unable to open the sek file.", Run(NameOf(RefusalProbe), "secure.sek"))
+        Finally
+            Environment.SetEnvironmentVariable("TMPDIR", Nothing)
+        End Try
+        Assert.Empty(temp.GetFiles("*.tmp"))
+        temp.Delete(True)
     End Sub
 
     Friend Shared Iterator Function RefusalProbe(ByVal f As DalnelioPrint) As IEnumerable

@@ -7,6 +7,7 @@ Partial Friend Class DalnelioPrint
     Dim glb_PageSettings As Boolean = False
     Dim glb_Teller As Integer = 0
     Dim glb_FileName As String
+    Dim sEncryptedSek As Boolean
     Dim PrintPreviewControl1 As New System.Windows.Forms.PrintPreviewControl
     Dim glb_Changed As Boolean = False
     Dim glb_PassWord As String
@@ -155,7 +156,6 @@ Partial Friend Class DalnelioPrint
 
         If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream)
         ocrIStream = Nothing
-        If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStreamStr.iStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStreamStr.iStream)
         ocrIStreamStr.iStream = Nothing
         ocrIStreamStr = Nothing
 
@@ -184,13 +184,14 @@ Partial Friend Class DalnelioPrint
                 ReDim ocr2(13)
                 btes2 = ocrIStreamStr2.Read(ocr2, 0, 12)
 
-                PicImage = System.Drawing.Image.FromStream(ocrIStreamStr2)
+                Using StreamImage As Image = System.Drawing.Image.FromStream(ocrIStreamStr2)
+                    PicImage = New Bitmap(StreamImage)
+                End Using
 
                 ocrIStreamStr2.Close()
 
                 If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStream2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream2)
                 ocrIStream2 = Nothing
-                If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStreamStr2.iStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStreamStr2.iStream)
                 ocrIStreamStr2.iStream = Nothing
                 ocrIStreamStr2 = Nothing
 
@@ -218,6 +219,7 @@ Partial Friend Class DalnelioPrint
                     Else
                         Exit Sub
                     End If
+                    On Error GoTo 0
                 Else
                     e.Cancel = True
                     Exit Sub
@@ -501,6 +503,7 @@ Partial Friend Class DalnelioPrint
                 End If
 
             Next j
+            PicImage.Dispose()
         Else
             Dim font As Font
             Dim astr As String
@@ -634,6 +637,7 @@ ErrHandler:
             End If
 
             Me.Controls.Remove(PrintPreviewControl1)
+            PrintPreviewControl1.Dispose()
             PrintPreviewControl1 = Nothing
 
             PrintPreviewControl1 = New System.Windows.Forms.PrintPreviewControl
@@ -697,15 +701,16 @@ ErrHandler:
 
     Private Sub DalnelioPrint_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave, MyBase.FormClosed
 
-        OrgDALNELIOFile.Close()
+        If Not (OrgDALNELIOFile Is Nothing) Then OrgDALNELIOFile.Close()
         OrgDALNELIOFile = Nothing
 
         Dim TempFolder, TempToSaveName As String
 
         TempFolder = System.Windows.Forms.Application.StartupPath
-        TempFolder.TrimEnd("\"c)
+        TempFolder = TempFolder.TrimEnd("\"c)
         TempToSaveName = TempFolder + "\temp\file.kes"
         System.IO.File.Delete(TempToSaveName)
+        If sEncryptedSek Then System.IO.File.Delete(glb_FileName)
 
     End Sub
 
@@ -735,7 +740,6 @@ ErrHandler:
 
         Dim aarr() As String
         aarr = Split(glb_FileName, "\", -1, CompareMethod.Text)
-        Dim sEncryptedSek As Boolean
         sEncryptedSek = False
         If (glb_FileName.Substring(glb_FileName.Length - 3, 3).ToLower = "sek") Then
 
@@ -752,6 +756,7 @@ ErrHandler:
                 glb_FileName = NewFileName
                 sEncryptedSek = True
             Else
+                System.IO.File.Delete(NewFileName)
                 MsgBox("Unable to open the sek file.", MsgBoxStyle.Critical, "Print KES")
 
                 Application.Exit()
@@ -769,7 +774,7 @@ ErrHandler:
         TempToSaveName = TempFolder + "\temp\file.kes"
         CreateFolderPath(TempToSaveName)
 
-        If TempDALNELIO Is Nothing Then
+        If TempDALNELIO Is Nothing And Not (sEncryptedSek) Then
 
             If Not (sEncryptedSek) Then
                 File.Copy(glb_FileName, TempToSaveName, True)
