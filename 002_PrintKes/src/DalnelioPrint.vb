@@ -776,9 +776,7 @@ ErrHandler:
 
         If TempDALNELIO Is Nothing And Not (sEncryptedSek) Then
 
-            If Not (sEncryptedSek) Then
-                File.Copy(glb_FileName, TempToSaveName, True)
-            End If
+            File.Copy(glb_FileName, TempToSaveName, True)
 
             Dim fileInfo As IO.FileInfo
             fileInfo = My.Computer.FileSystem.GetFileInfo(TempToSaveName)
