@@ -9,7 +9,7 @@ namespace FILESYSTEMLib
     /// object, so signatures, marshalling attributes and DispIds must match the type library
     /// exactly or calls bind to the wrong entry.
     /// </summary>
-    [ComImport, TypeLibType((short)2), Guid("050E8A64-2100-11D0-9EDD-444553540000"), ClassInterface((short)0)]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("050E8A64-2100-11D0-9EDD-444553540000"), ClassInterface(ClassInterfaceType.None)]
     public class PAGEClass : IPage, PAGE
     {
         /// <summary>

@@ -8,7 +8,7 @@ namespace FILESYSTEMLib
     /// The events string is a null-separated list ending in two nulls, as ComSourceInterfaces
     /// expects; dropping the terminators breaks event hookup.
     /// </summary>
-    [ComSourceInterfaces("FILESYSTEMLib._DPageManagerEvents\0\0"), Guid("AA3F43C3-1C3D-11D0-9EDD-444553540000"), ClassInterface((short)0), ComImport, TypeLibType((short)0x26)]
+    [ComSourceInterfaces("FILESYSTEMLib._DPageManagerEvents\0\0"), Guid("AA3F43C3-1C3D-11D0-9EDD-444553540000"), ClassInterface(ClassInterfaceType.None), ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
     public class PageManagerClass : _DPageManager, PageManager, _DPageManagerEvents_Event
     {
         /// <summary>

@@ -8,7 +8,7 @@ namespace FILESYSTEMLib
     /// Wrapper for the section collection; member order and DispIds follow the type library, and
     /// DispId 1 has no member here.
     /// </summary>
-    [ComImport, ClassInterface((short)0), TypeLibType((short)2), Guid("00BFCCC1-276E-11D0-9EDD-444553540000")]
+    [ComImport, ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("00BFCCC1-276E-11D0-9EDD-444553540000")]
     public class SECTIONCOLLECTIONClass : ISectionCollection, SECTIONCOLLECTION
     {
         /// <summary>

@@ -5,11 +5,11 @@ using System.Runtime.InteropServices;
 namespace FILESYSTEMLib
 {
     /// <summary>
-    /// Dispatch-only interface (InterfaceType 2), so every call goes through IDispatch by DispId;
+    /// Dispatch-only interface (InterfaceIsIDispatch), so every call goes through IDispatch by DispId;
     /// the names and the order of members carry no binding weight, but the DispIds must match the
     /// coclass and the type library.
     /// </summary>
-    [TypeLibType((short)0x1010), Guid("AA3F43C1-1C3D-11D0-9EDD-444553540000"), InterfaceType((short)2), ComImport]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable), Guid("AA3F43C1-1C3D-11D0-9EDD-444553540000"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), ComImport]
     public interface _DPageManager
     {
         /// <summary>

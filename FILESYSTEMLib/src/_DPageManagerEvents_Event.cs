@@ -6,7 +6,7 @@ namespace FILESYSTEMLib
     /// .NET view of the component's event interface: for a COM object the runtime reads
     /// ComEventInterface and hands subscriptions to the event provider it names.
     /// </summary>
-    [ComEventInterface(typeof(_DPageManagerEvents), typeof(_DPageManagerEvents_EventProvider)), TypeLibType((short)0x10), ComVisible(false)]
+    [ComEventInterface(typeof(_DPageManagerEvents), typeof(_DPageManagerEvents_EventProvider)), TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface _DPageManagerEvents_Event
     {
         event _DPageManagerEvents_RequestPasswordEventHandler RequestPassword;
