@@ -37,17 +37,17 @@ namespace FILESYSTEMLib {
         public int m_dwCookie;
         
         /// <summary>
-        /// b and c are passed by ref so values a handler writes to them flow back to the component
-        /// that raised the event.
+        /// password and cancel are passed by ref so values a handler writes to them flow back to the
+        /// component that raised the event.
         /// </summary>
-        public void RequestPassword(int a, ref string b, ref bool c) {
+        public void RequestPassword(int requestCount, ref string password, ref bool cancel) {
             // Reading the field into a local once means a concurrent clear between the null check
             // and the call cannot cause a null invocation.
             _DPageManagerEvents_RequestPasswordEventHandler handler = this.m_RequestPasswordDelegate;
             // Null when no delegate has been attached yet; the call then returns without touching
-            // b or c, leaving the component's values as they were.
+            // password or cancel, leaving the component's values as they were.
             if ((handler != null)) {
-                handler(a, ref b, ref c);
+                handler(requestCount, ref password, ref cancel);
             }
         }
         
@@ -86,30 +86,12 @@ namespace FILESYSTEMLib {
         /// together, so add and remove can rely on them being non-null at the same time.
         /// </summary>
         private void Init() {
-            System.Runtime.InteropServices.ComTypes.IConnectionPoint tmp = null;
             // Interface ID of the event interface whose connection point is requested; it must
             // match the component's outgoing interface or FindConnectionPoint fails.
-            System.Guid g = new System.Guid(new byte[] {
-                        194,
-                        67,
-                        63,
-                        170,
-                        61,
-                        28,
-                        208,
-                        17,
-                        158,
-                        221,
-                        68,
-                        69,
-                        83,
-                        84,
-                        0,
-                        0});
+            System.Guid g = typeof(_DPageManagerEvents).GUID;
             // Through the ComTypes interface a failing HRESULT surfaces as a COMException, which
             // propagates out of add_RequestPassword before any sink is created.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tmp));
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref g, out this.m_ConnectionPoint);
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -119,30 +101,27 @@ namespace FILESYSTEMLib {
         /// </summary>
         public void add_RequestPassword(_DPageManagerEvents_RequestPasswordEventHandler handler) {
             _DPageManagerEvents_SinkHelper callbackObject;
-            int cookie;
-            bool b = false;
+            bool lockTaken = false;
             try {
-                // The lockTaken overload sets b only once the lock is held, so the finally block
+                // The lockTaken overload sets lockTaken only once the lock is held, so the finally block
                 // exits the monitor only if it was entered.
-                System.Threading.Monitor.Enter(this, ref b);
+                System.Threading.Monitor.Enter(this, ref lockTaken);
                 // First subscription, or first after all handlers were removed; the lookup is
                 // deferred to here so constructing the provider does no COM work.
                 if ((this.m_ConnectionPoint == null)) {
                     this.Init();
                 }
                 callbackObject = new _DPageManagerEvents_SinkHelper();
-                cookie = 0;
                 // The sink is advised before its delegate is set; a callback arriving in that gap
                 // finds a null delegate and does nothing.
-                this.m_ConnectionPoint.Advise(callbackObject, out cookie);
-                callbackObject.m_dwCookie = cookie;
+                this.m_ConnectionPoint.Advise(callbackObject, out callbackObject.m_dwCookie);
                 callbackObject.m_RequestPasswordDelegate = handler;
                 // Added only after Advise succeeds, so a failing Advise leaves no sink in the list
                 // and nothing for remove to unadvise.
                 this.m_aEventSinkHelpers.Add(callbackObject);
             }
             finally {
-                if (b) {
+                if (lockTaken) {
                     System.Threading.Monitor.Exit(this);
                 }
             }
@@ -156,9 +135,9 @@ namespace FILESYSTEMLib {
             int index;
             int n;
             _DPageManagerEvents_SinkHelper sinkHelper;
-            bool b = false;
+            bool lockTaken = false;
             try {
-                System.Threading.Monitor.Enter(this, ref b);
+                System.Threading.Monitor.Enter(this, ref lockTaken);
                 // Null before any add and after the last handler was removed, in which case there
                 // is nothing to unadvise.
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -189,7 +168,7 @@ namespace FILESYSTEMLib {
                 }
             }
             finally {
-                if (b) {
+                if (lockTaken) {
                     System.Threading.Monitor.Exit(this);
                 }
             }
