@@ -4,7 +4,7 @@ Imports System.Text
 Imports oleIStream = Microsoft.VisualStudio.OLE.Interop.IStream
 Partial Friend Class DalnelioPrint
 
-    Dim glb_PageSettings As Boolean = False
+    Dim glb_Landscape As Boolean = False
     Dim glb_Teller As Integer = 0
     Dim glb_FileName As String
     Dim sEncryptedSek As Boolean
@@ -145,7 +145,7 @@ Partial Friend Class DalnelioPrint
 
         ocrIStream = Page.OCRStream.IStream
         li.QuadPart = 0
-        ocrIStream.Seek(li, 0, Nothing)
+        ocrIStream.Seek(li, Microsoft.VisualStudio.OLE.Interop.STREAM_SEEK.STREAM_SEEK_SET, Nothing)
 
         ocrIStreamStr = New IStreamStream
         ocrIStreamStr.iStream = ocrIStream
@@ -169,31 +169,31 @@ Partial Friend Class DalnelioPrint
 
             Dim sTemp As String = ""
             If (bColor) Then
-                Dim ocrIStream2 As oleIStream
-                Dim ocrIStreamStr2 As IStreamStream
-                Dim ocr2() As Byte
+                Dim colorIStream As oleIStream
+                Dim colorIStreamStr As IStreamStream
+                Dim colorHeader() As Byte
                 Dim btes2 As Integer
                 Dim li2 As Microsoft.VisualStudio.OLE.Interop.LARGE_INTEGER
 
-                ocrIStream2 = Page.ColorInfoStream.IStream
+                colorIStream = Page.ColorInfoStream.IStream
                 li2.QuadPart = 0
-                ocrIStream2.Seek(li2, 0, Nothing)
+                colorIStream.Seek(li2, Microsoft.VisualStudio.OLE.Interop.STREAM_SEEK.STREAM_SEEK_SET, Nothing)
 
-                ocrIStreamStr2 = New IStreamStream
-                ocrIStreamStr2.iStream = ocrIStream2
-                ReDim ocr2(13)
-                btes2 = ocrIStreamStr2.Read(ocr2, 0, 12)
+                colorIStreamStr = New IStreamStream
+                colorIStreamStr.iStream = colorIStream
+                ReDim colorHeader(13)
+                btes2 = colorIStreamStr.Read(colorHeader, 0, 12)
 
-                Using StreamImage As Image = System.Drawing.Image.FromStream(ocrIStreamStr2)
+                Using StreamImage As Image = System.Drawing.Image.FromStream(colorIStreamStr)
                     PicImage = New Bitmap(StreamImage)
                 End Using
 
-                ocrIStreamStr2.Close()
+                colorIStreamStr.Close()
 
-                If System.Runtime.InteropServices.Marshal.IsComObject(ocrIStream2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ocrIStream2)
-                ocrIStream2 = Nothing
-                ocrIStreamStr2.iStream = Nothing
-                ocrIStreamStr2 = Nothing
+                If System.Runtime.InteropServices.Marshal.IsComObject(colorIStream) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(colorIStream)
+                colorIStream = Nothing
+                colorIStreamStr.iStream = Nothing
+                colorIStreamStr = Nothing
 
             Else
                 If (Page.ContainsTextPicture) Then
@@ -404,31 +404,31 @@ Partial Friend Class DalnelioPrint
                     HiWord = GetHiWord(hl.TopLeft)
                     top = (HiWord * e.PageBounds.Height) / PicImage.Height
 
-                    Dim iLong, iLong2 As Long
-                    iLong = hl.HeightWidth
-                    iLong2 = hl.HeightWidth2
-                    If iLong <> 0 Then
+                    Dim HeightWidth, HeightWidth2 As Long
+                    HeightWidth = hl.HeightWidth
+                    HeightWidth2 = hl.HeightWidth2
+                    If HeightWidth <> 0 Then
                         Dim LoWord2, HiWord2 As ULong
-                        LoWord2 = GetLoWord(iLong2)
+                        LoWord2 = GetLoWord(HeightWidth2)
                         width = (LoWord2 * e.PageBounds.Width) / PicImage.Width
-                        HiWord2 = GetHiWord(iLong2)
+                        HiWord2 = GetHiWord(HeightWidth2)
                         height = (HiWord2 * e.PageBounds.Height) / PicImage.Height
 
                         ' here, we are setting the rectangle
                         Dim rect As Rectangle
                         rect = New Rectangle(left, top, width, height)
 
-                        If iLong = -1 Then
+                        If HeightWidth = -1 Then
                             'first design sticky note
                             Dim fontDyn As Font
                             Dim fontStyle2 As Integer
                             fontStyle2 = 0
 
                             If (glb_StickyNoteFontBold) Then
-                                fontStyle2 += 1
+                                fontStyle2 += FontStyle.Bold
                             End If
                             If (glb_StickyNoteFontItalic) Then
-                                fontStyle2 += 2
+                                fontStyle2 += FontStyle.Italic
                             End If
                             fontDyn = New Font(glb_StickyNoteFont, _
                                                    glb_StickyNoteFontSize, _
@@ -463,10 +463,10 @@ Partial Friend Class DalnelioPrint
                             fontStyle2 = 0
 
                             If (glb_TextNoteFontBold) Then
-                                fontStyle2 += 1
+                                fontStyle2 += FontStyle.Bold
                             End If
                             If (glb_TextNoteFontItalic) Then
-                                fontStyle2 += 2
+                                fontStyle2 += FontStyle.Italic
                             End If
                             fontDyn = New Font(glb_TextNoteFont, _
                                                    glb_TextNoteFontSize, _
@@ -549,7 +549,7 @@ Partial Friend Class DalnelioPrint
             posStart = InStr(tag, ";" & PropName & "=", CompareMethod.Text)
             If (posStart < 1) Then Exit Function
             posStart = posStart + Len(PropName) + 2
-            posEnd = InStr(posStart, tag, ";", 1)
+            posEnd = InStr(posStart, tag, ";", CompareMethod.Text)
             If (posEnd < 1) Then posEnd = Len(tag) + 1
             'Extract the substring
             GetPropValueFromTag = Mid(tag, posStart, posEnd - posStart)
@@ -562,7 +562,7 @@ ErrHandler:
         Resume Next
     End Function
     Private Sub PrintDoc_QueryPageSettings(ByVal sender As Object, ByVal e As System.Drawing.Printing.QueryPageSettingsEventArgs) Handles PrintDoc.QueryPageSettings
-        e.PageSettings.Landscape = glb_PageSettings
+        e.PageSettings.Landscape = glb_Landscape
     End Sub
 
     Private Sub DalnelioPrint_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
@@ -620,8 +620,7 @@ ErrHandler:
         End If
     End Sub
     Sub UpdatePage()
-        If Not glb_Changed Then
-        Else
+        If glb_Changed Then
             If (IsNumeric(TextBoxPageNum.Text) = True) Then
                 Dim MaxPage As String
                 MaxPage = LblCurrPage.Text
@@ -738,8 +737,8 @@ ErrHandler:
 
         End If
 
-        Dim aarr() As String
-        aarr = Split(glb_FileName, "\", -1, CompareMethod.Text)
+        Dim PathParts() As String
+        PathParts = Split(glb_FileName, "\", -1, CompareMethod.Text)
         sEncryptedSek = False
         If (glb_FileName.Substring(glb_FileName.Length - 3, 3).ToLower = "sek") Then
 
@@ -957,7 +956,7 @@ ErrHandler:
 
         TotalPagesCount = Pages.Count
 
-        glb_PageSettings = False
+        glb_Landscape = False
 
         Page = Pages.Item(Pages.Count - 1)
         If (Page Is Nothing) Then
@@ -972,7 +971,7 @@ ErrHandler:
                 TempFileName = Page.CopyTextPictureFromPage
                 Pict = System.Drawing.Image.FromFile(TempFileName)
                 If ((Pict.Width > Pict.Height)) Then
-                    glb_PageSettings = True
+                    glb_Landscape = True
                 End If
 
             End If
@@ -994,8 +993,8 @@ errHandler:
 
         PrintPreviewControl1.Document = PrintDoc
         PrintPreviewControl1.AutoZoom = True
-        PrintPreviewControl1.Document.DocumentName = aarr(aarr.Length - 1)
-        Me.Text = "Print-KES (v5.0) - [" + aarr(aarr.Length - 1) + "]"
+        PrintPreviewControl1.Document.DocumentName = PathParts(PathParts.Length - 1)
+        Me.Text = "Print-KES (v5.0) - [" + PathParts(PathParts.Length - 1) + "]"
         PrintPreviewControl1.UseAntiAlias = False
 
         Button2.TabIndex = 2
