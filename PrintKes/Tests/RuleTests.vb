@@ -1,4 +1,4 @@
-'The rules that the jobs rest on, on the program's window made in the test.
+'The rules of the program's window (tag values, positions, colours, page numbers), on a window made in the test.
 Public Class RuleTests
     Implements IDisposable
 

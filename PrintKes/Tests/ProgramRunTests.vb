@@ -1,5 +1,5 @@
-'One test a job: each starts the program with its command line and probes its window.
-Public Class JobTests
+'Each test starts the program with its command line and probes its window.
+Public Class ProgramRunTests
 
     Private Shared ReadOnly Pages As String = Document("pages.kes", "Tag", "", "1/Picture", Picture(Color.Blue), "2/Picture", Picture(Color.Lime), "3/Picture", Picture(Color.Red))
 
