@@ -107,8 +107,7 @@ Partial Friend Class DalnelioPrint
         Dim Page
         Dim iPage As Integer
 
-        Dim rs = OrgDALNELIOFile.RootSection
-        Pages = rs.Pages
+        Pages = OrgDALNELIOFile.RootSection.Pages
 
         For iPage = 1 To iPageNum
             Page = Pages.Item(iPageNum)
@@ -949,8 +948,7 @@ ErrHandler:
         Dim Pages, Page
 
 
-        Dim rs = TempDALNELIO.RootSection
-        Pages = rs.Pages
+        Pages = TempDALNELIO.RootSection.Pages
 
         Dim TotalPagesCount As Integer
 
